@@ -191,9 +191,9 @@ Public Class dlgDownload
         If Not e.Error Is Nothing Then
 
 
-            ' A cancelled request is recognised by this text in the error. The dialog then closes
-            ' without a message box.
-            If InStr(e.Error.ToString, "Anfrage wurde ab") > 0 Then
+            ' A cancelled request is recognised by the Cancelled flag or by this text in the error.
+            ' The dialog then closes without a message box.
+            If e.Cancelled OrElse InStr(e.Error.ToString, "Anfrage wurde ab") > 0 Then
                 swStopUhr.Stop()
                 frmMain.RemoveOwnedForm(Me)
                 Dispose()

@@ -432,7 +432,7 @@ Public Class frmMain
         End Try
 
     End Sub
-    Private Sub EinstellungenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenToolStripMenuItem.Click
+    Private Sub EinstellungenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenToolStripMenuItem.Click, EinstellungeToolStripMenuItem.Click
         Try
             'Einstellungen show the user the configuration-dialog of this application
             frmEinstellungen.ShowDialog()
