@@ -119,7 +119,7 @@ Friend Class AsyncFind
         Try
             Dim device As New UPnPDevice(New Uri(location))
             Post(Sub() Callback.DeviceAdded(Handle, device))
-        Catch ex As WebException
+        Catch ex As Exception
             ' A device whose description cannot be read is not reported; a later answer may try again.
             SyncLock Reported
                 Reported.Remove(udn)
