@@ -114,15 +114,15 @@ Public Class dlgDownload
 
     Private Sub DownloadProgressCallback(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
 
-        Dim lngGeschwindigkeit As Int32
+        Dim lngGeschwindigkeit As Int64
         Dim intProzent As Integer
         Try
             ' The watch is paused while this handler runs and resumed at the end, so time spent
             ' updating labels is not counted in the speed sample.
             swStopUhr.Stop()
 
-            'Vergleiche ob Stopuhr über 1000 ist
-            If swStopUhr.ElapsedMilliseconds > 1000 Or intDownloadProgress = 100 Then
+            'Vergleiche ob Stopuhr über 1000 ist (nach 100 Aufrufen nur, wenn Zeit vergangen ist, sonst teilt sie durch 0)
+            If swStopUhr.ElapsedMilliseconds > 1000 Or (intDownloadProgress = 100 And swStopUhr.ElapsedMilliseconds > 0) Then
                 'Ist Stopuhr über 1000 berechne die Downloadgeschwindigkeit
                 lngGeschwindigkeit = Math.Round((e.BytesReceived - lngZwischenspeicher) / (swStopUhr.ElapsedMilliseconds / 1000))
 

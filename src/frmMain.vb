@@ -504,6 +504,8 @@ Public Class frmMain
                 e.Cancel = True
             End If
         End If
+        'hide the tray icon when the window closes, under Mono a visible tray icon blocks the end of the program
+        If Not e.Cancel Then niUPnPBrowser.Visible = False
     End Sub
 
     Private Sub App_DispatcherUnhandledException(sender As Object, e As UnhandledExceptionEventArgs)

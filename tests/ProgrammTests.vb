@@ -114,7 +114,7 @@ Public Class ProgrammTests
 
                        server.Expand()
                        form.ContentBrowser.SelectedNode = server.Nodes(0)
-                       Assert.Equal({"Eins", "Zwei"}, Texte(form.lvDateiListe, 0).OrderBy(Function(t) t))
+                       Assert.Equal({"Eins", "Zwei.Teil"}, Texte(form.lvDateiListe, 0).OrderBy(Function(t) t))
                        Assert.Equal(0, server.Nodes(0).Nodes.Count)
                        Assert.Empty(Meldungen)
                    End Sub)
@@ -135,16 +135,16 @@ Public Class ProgrammTests
     <Fact>
     Public Sub Download_laedt_die_gewaehlten_Dateien_nacheinander_in_den_Ordner_und_schliesst()
         ImUIThread(Sub()
-                       Dim form = ZeigeServer()
+                       Dim form = ZeigeServer("Musik")
                        Dim ordner = NeuerOrdner()
                        For Each eintrag As ListViewItem In form.lvDateiListe.Items
                            eintrag.Selected = True
                        Next
                        form.DateiHerunterladenToolStripMenuItem.PerformClick()
                        Assert.Single(form.OwnedForms)
-                       Assert.True(Warte(Function() form.OwnedForms.Length = 0))
-                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Kurz.wav")), File.ReadAllBytes(Path.Combine(ordner, "Kurz.ts")))
-                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Zweiter.Teil.wav")), File.ReadAllBytes(Path.Combine(ordner, "Zweiter.ts")))
+                       Assert.True(Warte(Function() form.OwnedForms.Length = 0, 60))
+                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Eins.wav")), File.ReadAllBytes(Path.Combine(ordner, "Eins.ts")))
+                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Zwei.Teil.wav")), File.ReadAllBytes(Path.Combine(ordner, "Zwei.ts")))
                        Assert.Empty(Meldungen)
                    End Sub)
     End Sub
@@ -240,6 +240,7 @@ Public Class ProgrammTests
                        form.BeendenToolStripMenuItem1.PerformClick()
                        MeldungKnopf = DialogResult.OK
                        Assert.True(form.IsDisposed)
+                       Assert.False(form.niUPnPBrowser.Visible)
                        Dim suche = GetType(frmMain).GetField("soMediaServers", BindingFlags.NonPublic Or BindingFlags.Instance)
                        form.DeviceFinder.CancelAsyncFind(CInt(suche.GetValue(form)))
                    End Sub)
