@@ -218,9 +218,10 @@ Public Class ProgrammTests
         ImUIThread(Sub()
                        Dim form = Programm()
                        form.WindowState = FormWindowState.Minimized
+                       Assert.True(Warte(Function() form.WindowState = FormWindowState.Minimized, 5))
                        GetType(frmMain).GetMethod("niUPnPBrowser_MouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).
                            Invoke(form, {form.niUPnPBrowser, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
-                       Assert.Equal(FormWindowState.Normal, form.WindowState)
+                       Assert.True(Warte(Function() form.WindowState = FormWindowState.Normal, 5))
                    End Sub)
     End Sub
 
