@@ -79,7 +79,7 @@ Friend Class AsyncFind
                 SearchSocket.Client.ReceiveTimeout = CInt(Math.Max(1, (deadline - DateTime.Now).TotalMilliseconds))
                 Dim sender As IPEndPoint = Nothing
                 Dim answer = ParseMessage(SearchSocket.Receive(sender))
-                If answer.ContainsKey("LOCATION") AndAlso answer.ContainsKey("USN") Then Report(answer("LOCATION"), answer("USN"))
+                If answer.ContainsKey("LOCATION") AndAlso answer.ContainsKey("USN") Then Report(answer("LOCATION"), UdnOf(answer("USN")))
             Loop
         Catch ex As SocketException
         Catch ex As ObjectDisposedException
@@ -93,7 +93,7 @@ Friend Class AsyncFind
                 Dim sender As IPEndPoint = Nothing
                 Dim message = ParseMessage(NotifySocket.Receive(sender))
                 If Not message("").StartsWith("NOTIFY") OrElse Not message.ContainsKey("USN") Then Continue Do
-                Dim udn = message("USN").Split({"::"}, StringSplitOptions.None)(0)
+                Dim udn = UdnOf(message("USN"))
                 Select Case message("NTS")
                     Case "ssdp:byebye"
                         Dim known As Boolean
@@ -102,7 +102,7 @@ Friend Class AsyncFind
                         End SyncLock
                         If known Then Post(Sub() Callback.DeviceRemoved(Handle, udn))
                     Case "ssdp:alive"
-                        If message("NT") = TypeUri Then Report(message("LOCATION"), message("USN"))
+                        If message("NT") = TypeUri Then Report(message("LOCATION"), udn)
                 End Select
             Loop
         Catch ex As SocketException
@@ -111,8 +111,7 @@ Friend Class AsyncFind
     End Sub
 
     ''' <summary>Reads the device's description and reports it, unless this find has reported it already.</summary>
-    Private Sub Report(ByVal location As String, ByVal usn As String)
-        Dim udn = usn.Split({"::"}, StringSplitOptions.None)(0)
+    Private Sub Report(ByVal location As String, ByVal udn As String)
         SyncLock Reported
             If Not Reported.Add(udn) Then Return
         End SyncLock
@@ -137,6 +136,11 @@ Friend Class AsyncFind
             Context.Post(deliver, Nothing)
         End If
     End Sub
+
+    ''' <summary>The device's UDN, the part of a USN before "::".</summary>
+    Private Shared Function UdnOf(ByVal usn As String) As String
+        Return usn.Split({"::"}, StringSplitOptions.None)(0)
+    End Function
 
     ''' <summary>The start line under the key "", then each header by its name, in any case.</summary>
     Private Shared Function ParseMessage(ByVal data As Byte()) As Dictionary(Of String, String)

@@ -4,6 +4,8 @@ Public Class UPnPService
     Private Shared ReadOnly Soap As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"
     Private ReadOnly ControlUrl As Uri
     Private ReadOnly ScpdUrl As Uri
+    'the service description, read at the first call
+    Private Scpd As XDocument
 
     Public ReadOnly Property ServiceTypeIdentifier As String
 
@@ -17,12 +19,13 @@ Public Class UPnPService
     ''' and gives back its out-arguments, in that order too, as an array in pvOutActionArgs.
     ''' A SOAP fault or an HTTP error throws a WebException.</summary>
     Public Function InvokeAction(ByVal bstrActionName As String, ByVal vInActionArgs As Object, ByRef pvOutActionArgs As Object) As Object
-        Dim scpd As XDocument
-        Using client As New WebClient
-            scpd = XDocument.Parse(client.DownloadString(ScpdUrl))
-        End Using
-        Dim ns As XNamespace = scpd.Root.Name.Namespace
-        Dim action = scpd.Descendants(ns + "action").First(Function(a) a.Element(ns + "name").Value = bstrActionName)
+        If Scpd Is Nothing Then
+            Using client As New WebClient
+                Scpd = XDocument.Parse(client.DownloadString(ScpdUrl))
+            End Using
+        End If
+        Dim ns As XNamespace = Scpd.Root.Name.Namespace
+        Dim action = Scpd.Descendants(ns + "action").First(Function(a) a.Element(ns + "name").Value = bstrActionName)
         Dim arguments = action.Descendants(ns + "argument")
         Dim inNames = ArgumentNames(arguments, ns, "in")
         Dim inValues = CType(vInActionArgs, Object())
