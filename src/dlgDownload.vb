@@ -90,7 +90,7 @@ Public Class dlgDownload
             DownloadClient.DownloadFileAsync(objDownload.Resource(0).URI, strDownloadPfad & "\" & DownloadDateiname(objDownload), objDownload)
 
         Catch ex As Net.WebException
-            MsgBox(ex.Response.ToString)
+            MsgBox(If(ex.Response Is Nothing, ex.ToString, ex.Response.ToString))
         Catch ex As Exception
             MsgBox(ex.ToString)
 
@@ -121,8 +121,8 @@ Public Class dlgDownload
             ' updating labels is not counted in the speed sample.
             swStopUhr.Stop()
 
-            'Vergleiche ob Stopuhr über 1000 ist (nach 100 Aufrufen nur, wenn Zeit vergangen ist, sonst teilt sie durch 0)
-            If swStopUhr.ElapsedMilliseconds > 1000 Or (intDownloadProgress = 100 And swStopUhr.ElapsedMilliseconds > 0) Then
+            'Vergleiche ob Stopuhr über 1000 ist (ab 100 Aufrufen, sobald Zeit vergangen ist, sonst teilt sie durch 0)
+            If swStopUhr.ElapsedMilliseconds > 1000 Or (intDownloadProgress >= 100 And swStopUhr.ElapsedMilliseconds > 0) Then
                 'Ist Stopuhr über 1000 berechne die Downloadgeschwindigkeit
                 lngGeschwindigkeit = Math.Round((e.BytesReceived - lngZwischenspeicher) / (swStopUhr.ElapsedMilliseconds / 1000))
 
@@ -145,12 +145,12 @@ Public Class dlgDownload
 
 
             'Verbleibende Zeit zum Herunterladen ausrechnen
-            If lngGeschwindigkeit > 0 Then
+            If lngGeschwindigkeit > 0 And CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size > 0 Then
                 ' The cast requires the UserState passed to DownloadFileAsync to be a CD_Item.
                 ' Remaining minutes are the bytes left divided by the speed, divided by 60; for
                 ' example 600,000,000 bytes left at 1,000,000 bytes/s gives 10. The text only
                 ' changes on calls that took a speed sample, because the speed is local to this
-                ' call.
+                ' call, and only when the server gave the size.
                 lbRestDownloadZeit.Text = "Verbleibende Zeit: " & CStr(Math.Round((((CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size - e.BytesReceived) / lngGeschwindigkeit) / 60))) & " Minuten"
 
             End If
@@ -314,13 +314,8 @@ Public Class dlgDownload
     Private Function Dateinameermitteln(ByVal strTitle As String) As String
         Dim strDateiname As String
 
-        ' The title is cut at its first dot, for example "Show.Part2" becomes "Show".
-        If InStr(strTitle, ".") Then
-            strDateiname = PruefeUngueltigeZeichen(Strings.Left(strTitle, InStr(strTitle, ".") - 1))
-        Else
-            strDateiname = PruefeUngueltigeZeichen(strTitle)
-
-        End If
+        ' The whole title is kept, dots included, so "Show.Part1" and "Show.Part2" get two files.
+        strDateiname = PruefeUngueltigeZeichen(strTitle)
 
         Return strDateiname
 

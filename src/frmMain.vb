@@ -216,7 +216,8 @@ Public Class frmMain
 
             'check the result of the call
             If Result Is Nothing Then
-                'result is NULL (error on the server)
+                'result is NULL (error on the server or empty container), so no files are listed
+                Me.lvDateiListe.Items.Clear()
                 Return False
             Else
                 'display the items of the container (download UPnP-Items)
@@ -226,9 +227,10 @@ Public Class frmMain
                     'list files only
                     If TypeOf c Is UPnP_AV.ContentDirectory_v1.CD_Item Then
                         ' Each item is fetched again individually, which costs one extra server
-                        ' call per file. An item without a resource throws on Resource(0), and the
-                        ' catch then stops the listing partway.
+                        ' call per file. An item without a resource has nothing to download and
+                        ' is skipped.
                         c = Me.UPnPTools.GetCDObjectInformation(c.ID, Me.ContentDirectory)
+                        If c.Resource.Length = 0 Then Continue For
 
                         Dim lvi As New ListViewItem(c.Title)
                         ' The download handler reads this Tag back as the CD_Object to download.

@@ -107,15 +107,19 @@ Public Class ProgrammTests
                        Dim form = ZeigeServer()
                        Dim server = form.ContentBrowser.Nodes(0)
                        Assert.Equal(Testserver, server.Text)
-                       Assert.Equal({"Musik"}, server.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                       Assert.Equal({"Leer", "Musik"}, server.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).OrderBy(Function(t) t))
                        Assert.Equal({"Kurz", "Zweiter.Teil"}, Texte(form.lvDateiListe, 0).OrderBy(Function(t) t))
                        Assert.Equal({"7,86 KB", "23,48 KB"}, Texte(form.lvDateiListe, 1).OrderBy(Function(t) t.Length))
                        Assert.Equal({"0:00:01.000", "0:00:03.000"}, Texte(form.lvDateiListe, 2).OrderBy(Function(t) t))
 
                        server.Expand()
-                       form.ContentBrowser.SelectedNode = server.Nodes(0)
-                       Assert.Equal({"Eins", "Zwei.Teil"}, Texte(form.lvDateiListe, 0).OrderBy(Function(t) t))
-                       Assert.Equal(0, server.Nodes(0).Nodes.Count)
+                       Dim musik = server.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Musik")
+                       form.ContentBrowser.SelectedNode = musik
+                       Assert.Equal({"Eins", "Zwei.Schluss", "Zwei.Teil"}, Texte(form.lvDateiListe, 0).OrderBy(Function(t) t))
+                       Assert.Equal(0, musik.Nodes.Count)
+                       'an empty folder lists no files, not those of the folder before
+                       form.ContentBrowser.SelectedNode = server.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Leer")
+                       Assert.Equal(0, form.lvDateiListe.Items.Count)
                        Assert.Empty(Meldungen)
                    End Sub)
     End Sub
@@ -144,7 +148,9 @@ Public Class ProgrammTests
                        Assert.Single(form.OwnedForms)
                        Assert.True(Warte(Function() form.OwnedForms.Length = 0, 60))
                        Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Eins.wav")), File.ReadAllBytes(Path.Combine(ordner, "Eins.ts")))
-                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Zwei.Teil.wav")), File.ReadAllBytes(Path.Combine(ordner, "Zwei.ts")))
+                       'titles that share the text before a dot still get a file each
+                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Zwei.Teil.wav")), File.ReadAllBytes(Path.Combine(ordner, "Zwei.Teil.ts")))
+                       Assert.Equal(File.ReadAllBytes(Path.Combine(Medienordner, "Musik", "Zwei.Schluss.wav")), File.ReadAllBytes(Path.Combine(ordner, "Zwei.Schluss.ts")))
                        Assert.Empty(Meldungen)
                    End Sub)
     End Sub
@@ -172,12 +178,12 @@ Public Class ProgrammTests
                        Next
                        form.DateiHerunterladenToolStripMenuItem.PerformClick()
                        Dim dialog = CType(form.OwnedForms.Single(), dlgDownload)
-                       Assert.Equal("Download 1 / 2", dialog.lbGesamteDownloads.Text)
+                       Assert.Equal("Download 1 / 3", dialog.lbGesamteDownloads.Text)
                        dialog.Cancel_Button.PerformClick()
                        Warte(Function() False, 3)
                        Assert.True(dialog.IsDisposed)
                        Assert.Empty(Meldungen)
-                       Assert.False(File.Exists(Path.Combine(ordner, "Zwei.ts")))
+                       Assert.Empty(Directory.GetFiles(ordner, "Zwei*"))
                    End Sub)
     End Sub
 
