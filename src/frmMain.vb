@@ -418,17 +418,17 @@ Public Class frmMain
         'List all files in an array
         Dim FileList(Me.lvDateiListe.SelectedItems.Count - 1) As UPnP_AV.ContentDirectory_v1.CD_Object
         Dim i As Integer
-        Dim ii As New dlgDownload
+        Dim Downloaddialog As New dlgDownload
         Try
             For i = 0 To Me.lvDateiListe.SelectedItems.Count - 1
                 FileList(i) = CType(Me.lvDateiListe.SelectedItems(i).Tag, UPnP_AV.ContentDirectory_v1.CD_Object)
             Next
             ' The file list is handed to the download dialog through its Tag.
-            ii.Tag = FileList
+            Downloaddialog.Tag = FileList
             ' Owning the dialog is what lets the closing handler count running downloads.
-            Me.AddOwnedForm(ii)
+            Me.AddOwnedForm(Downloaddialog)
             'open new download progressbar instance
-            ii.Show()
+            Downloaddialog.Show()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
