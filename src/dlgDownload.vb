@@ -158,7 +158,7 @@ Public Class dlgDownload
             'Prozentanzeige ermitteln
             If CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size > 0 Then
                 ' For example, 250 of 1000 bytes gives 25.
-                intProzent = Math.Round((CType(e.BytesReceived * 100, Double) / CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size))
+                intProzent = Math.Round((e.BytesReceived * 100 / CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size))
             Else
                 ' The percent starts at 0 on every call, so without a known size the bar shows 1.
                 intProzent += 1
@@ -170,7 +170,7 @@ Public Class dlgDownload
 
             pbDownloadFortschritt.Value = intProzent
 
-            lbDowloadBytes.Text = Dateigroesseformatieren(e.BytesReceived) & " / " & Dateigroesseformatieren(CLng(CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size))
+            lbDowloadBytes.Text = Dateigroesseformatieren(e.BytesReceived) & " / " & Dateigroesseformatieren(CType(e.UserState, UPnP_AV.ContentDirectory_v1.CD_Item).Resource(0).size)
 
             'Hochzählen des Download ProgressZählers
             intDownloadProgress = intDownloadProgress + 1
@@ -284,11 +284,7 @@ Public Class dlgDownload
 
 
     Private Function DownloadDateiname(ByVal objDownloadResource As UPnP_AV.ContentDirectory_v1.CD_Object) As String
-        Dim strDateiname As String
-
-        strDateiname = Dateinameermitteln(objDownloadResource.Title) & Dateierweiterungermitteln(objDownloadResource.Resource(0).protocolInfo)
-
-        Return strDateiname
+        Return Dateinameermitteln(objDownloadResource.Title) & Dateierweiterungermitteln(objDownloadResource.Resource(0).protocolInfo)
 
     End Function
 
@@ -312,12 +308,8 @@ Public Class dlgDownload
     End Function
 
     Private Function Dateinameermitteln(ByVal strTitle As String) As String
-        Dim strDateiname As String
-
         ' The whole title is kept, dots included, so "Show.Part1" and "Show.Part2" get two files.
-        strDateiname = PruefeUngueltigeZeichen(strTitle)
-
-        Return strDateiname
+        Return PruefeUngueltigeZeichen(strTitle)
 
     End Function
 

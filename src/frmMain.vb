@@ -236,7 +236,7 @@ Public Class frmMain
                         ' The download handler reads this Tag back as the CD_Object to download.
                         lvi.Tag = c
                         lvi.ImageKey = "datei"
-                        lvi.SubItems.Add(dlgDownload.Dateigroesseformatieren(CType(c.Resource(0).size, Long)))
+                        lvi.SubItems.Add(dlgDownload.Dateigroesseformatieren(c.Resource(0).size))
                         lvi.SubItems.Add(c.Resource(0).duration)
                         lvDateiListe.Items.Add(lvi)
                     End If
@@ -334,16 +334,15 @@ Public Class frmMain
             inArguments.SetValue(0, 4)                                              'Requested Count
             inArguments.SetValue("", 5)                                             'SortCriteria
 
-            Dim wrappedResult As Object
             ' Invoke errors are swallowed here. A failed call leaves outArguments(0) Nothing,
             ' which is caught by the check below.
             Try
-                wrappedResult = Me.ContentDirectory.InvokeAction("Browse", inArguments, outArguments)
+                Me.ContentDirectory.InvokeAction("Browse", inArguments, outArguments)
             Catch
             End Try
 
             'check the response of the call($objectID)
-            If outArguments(0) Is Nothing = True Then
+            If outArguments(0) Is Nothing Then
                 Return Nothing
             End If
 
